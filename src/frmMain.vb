@@ -88,7 +88,7 @@ Public Class frmMain
                                     cnt_wait = 10
                                     M2ComPort.Write("EXIT")
                                     Thread.Sleep(100)
-                                    M2ComPort.Write("at+cscriptstart=""autorun.out"",1")
+                                    M2ComPort.Write("at+cscriptstart=""autorun.out"",1" & vbCrLf)
                                     Thread.Sleep(5000)
                                     Op = "WAITING_OK"
                                     cnt_wait = 10
