@@ -17,18 +17,18 @@ if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:97
   sleep 1
 fi
-export LD_PRELOAD="$PWD/stubs/bin/libptyserial.so"
+preload="$PWD/stubs/bin/libptyserial.so"
 case "${1:-}" in
   test)
     dotnet build tests -nologo -v q -clp:ErrorsOnly
     packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')
-    timeout 300 mono "$packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe" tests/bin/Debug/net48/WM2Net.Tests.dll
+    LD_PRELOAD="$preload" timeout 300 mono "$packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe" tests/bin/Debug/net48/WM2Net.Tests.dll
     ;;
   start)
     PORT=${PORT:-/dev/ttyUSB0}
     socat pty,raw,echo=0,link="$PORT" "EXEC:mono $PWD/stubs/Modem/bin/Debug/net48/Modem.exe ${MODEM_ARGS:--signal 21 APN=m2m.example ID=1001 PERIOD=60}" &
     while [ ! -e "$PORT" ]; do sleep 0.1; done
-    mono src/bin/Debug/net48/WM2Net.exe
+    LD_PRELOAD="$preload" mono src/bin/Debug/net48/WM2Net.exe
     ;;
   *) echo "usage: bash run.sh test|start" >&2; exit 2 ;;
 esac
