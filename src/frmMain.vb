@@ -38,8 +38,6 @@ Public Class frmMain
     Private Sub ConectarButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConectarButton.Click
         Dim res As String = ""
         Cursor.Current = Cursors.WaitCursor
-        ' DeviceID holds the port name. With no ports listed, SelectedValue is Nothing.
-        Me.M2ComPort.PortName = Me.cboCOM.SelectedValue
         ' With this timeout, ReadLine throws after 1 s of silence. The read loops rely on that to
         ' leave or change state.
         Me.M2ComPort.ReadTimeout = 1000
@@ -49,6 +47,9 @@ Public Class frmMain
         Dim Params As New List(Of String)
         If Not Me.M2ComPort.IsOpen Then
             Try
+                ' DeviceID holds the port name. With no ports listed, SelectedValue is Nothing and
+                ' this line throws into the Catch below.
+                Me.M2ComPort.PortName = Me.cboCOM.SelectedValue
                 M2ComPort.Open()
                 Me.ConectarButton.Enabled = False
                 Me.DesconectarButton.Enabled = True
@@ -179,21 +180,24 @@ Public Class frmMain
                         cnt_wait = 10
                         M2ComPort.DiscardInBuffer()
                         M2ComPort.Write("at+cscriptstart=""settings.out"",1" & vbCrLf)
-                    Else
+                    ElseIf Me.Op = "GETTING_VARS" Then
                         Exit Do
+                    Else
+                        MsgBox("No se recibe respuesta. Favor reintente la conexión")
+                        Cursor.Current = Cursors.Default
+                        Exit Sub
                     End If
                 End Try
             Loop
 
             Dim portName As String
             Dim Param As ParameterControl
-            ' Each entry must contain "="; otherwise Split(...)(1) throws outside any handler.
-            ' Only the text between the first and second "=" becomes the value.
+            ' The value is all the text after the first "=", and empty when there is none.
             For Each portName In Params
                 Application.DoEvents()
                 Param = New ParameterControl
                 Param.VarName = portName.Split("=")(0)
-                Param.VarValue = portName.Split("=")(1)
+                Param.VarValue = Mid(portName, portName.Split("=")(0).Length + 2)
                 AddHandler Param.ParameterControl_ValueChanged, AddressOf Me.Param_Changed
                 Me.ParamsFlowLayoutPanel.Controls.Add(Param)
             Next
@@ -204,7 +208,8 @@ Public Class frmMain
     End Sub
     ''' <summary>
     ''' Sends NAME=VALUE as soon as a control changes and waits for a reply containing "OK+".
-    ''' SETTINGS:ERROR is checked only after a read times out, against the last line read.
+    ''' A read that times out first ends the wait and marks the control, whether the last line
+    ''' read was SETTINGS:ERROR, another reply or none.
     ''' </summary>
     Private Sub Param_Changed(ByRef sender As Object, ByVal e As EventArgs)
         Dim res As String = ""
@@ -220,10 +225,8 @@ Public Class frmMain
                 ctrl.ClearError()
                 res = M2ComPort.ReadLine()
             Catch ex As Exception
-                If res.Trim.Equals("SETTINGS:ERROR") Then
-                    ctrl.SetError()
-                    Exit Do
-                End If
+                ctrl.SetError()
+                Exit Do
             End Try
         Loop Until res.Trim.Contains("OK+")
     End Sub
@@ -240,7 +243,7 @@ Public Class frmMain
                 Catch ex As Exception
                     Exit Do
                 End Try
-            Loop Until res.Equals("+CSCRIPT: 0")
+            Loop Until res.Trim.Equals("+CSCRIPT: 0")
             ' Restarts the normal script, then waits 3 s before closing the port.
             M2ComPort.Write("at+cscriptstart=""autorun.out"",1" & vbCrLf)
             Thread.Sleep(3000)
@@ -261,15 +264,21 @@ Public Class frmMain
 
         If Me.M2ComPort.IsOpen Then
             ' WRITE and REBOOT must each be answered with SETTINGS:OK, in that order, before the
-            ' port is closed and the screen reset.
-            M2ComPort.Write("WRITE")
-            Do
-                res = M2ComPort.ReadLine
-            Loop Until res.Trim.Equals("SETTINGS:OK")
-            M2ComPort.Write("REBOOT")
-            Do
-                res = M2ComPort.ReadLine
-            Loop Until res.Trim.Equals("SETTINGS:OK")
+            ' port is closed and the screen reset. If a read times out first, the user is told and
+            ' stays connected.
+            Try
+                M2ComPort.Write("WRITE")
+                Do
+                    res = M2ComPort.ReadLine
+                Loop Until res.Trim.Equals("SETTINGS:OK")
+                M2ComPort.Write("REBOOT")
+                Do
+                    res = M2ComPort.ReadLine
+                Loop Until res.Trim.Equals("SETTINGS:OK")
+            Catch ex As Exception
+                MsgBox("No se recibe respuesta. Favor reintente la conexión")
+                Exit Sub
+            End Try
             Me.ParamsFlowLayoutPanel.Controls.Clear()
             Me.M2ComPort.Close()
 

@@ -25,6 +25,16 @@ Public Class FrmMainTests
         WaitUntil(Function() Not IO.File.Exists(PORT))
     End Sub
 
+    ''' <summary>Suspends socat, so the stand-in hears and answers nothing, and resumes it after 4 s.</summary>
+    Private Sub Silence()
+        Dim socatId As Integer = Socat.Id
+        Process.Start("kill", "-STOP " & socatId).WaitForExit()
+        Call New Threading.Thread(Sub()
+                                      Threading.Thread.Sleep(4000)
+                                      Process.Start("kill", "-CONT " & socatId).WaitForExit()
+                                  End Sub).Start()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         StopModem()
         If Form IsNot Nothing Then Form.Dispose()
@@ -52,8 +62,11 @@ Public Class FrmMainTests
                                     Next
                                 End Sub
         closer.Start()
-        action()
-        closer.Dispose()
+        Try
+            action()
+        Finally
+            closer.Dispose()
+        End Try
         Return shown
     End Function
 
@@ -117,6 +130,10 @@ Public Class FrmMainTests
         StopModem()
         Assert.StartsWith("ERROR al abrir puerto." & vbCrLf, Click("ConectarButton"))
         AssertReset()
+        ' No port listed: nothing is selected.
+        Find(Of ComboBox)("cboCOM").DataSource = New List(Of WM2NET.COM)
+        Assert.StartsWith("ERROR al abrir puerto." & vbCrLf, Click("ConectarButton"))
+        AssertReset()
     End Sub
 
     <Fact>
@@ -125,6 +142,8 @@ Public Class FrmMainTests
         Click("ConectarButton")
         Assert.Equal(Color.White, Edit("APN", "other.example").BackColor)
         Assert.Equal(Color.NavajoWhite, Edit("ID", "").BackColor)
+        Silence()
+        Assert.Equal(Color.NavajoWhite, Edit("APN", "unanswered.example").BackColor)
     End Sub
 
     <Fact>
@@ -136,6 +155,9 @@ Public Class FrmMainTests
         AssertReset()
         Click("ConectarButton")
         Assert.Equal("saved.example", Parameters()("APN").VarValue)
+        Silence()
+        Assert.Equal("No se recibe respuesta. Favor reintente la conexión", Click("GuardarButton"))
+        AssertConnected(0, "saved.example")
     End Sub
 
     <Fact>
