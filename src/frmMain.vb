@@ -190,14 +190,14 @@ Public Class frmMain
                 End Try
             Loop
 
-            Dim portName As String
+            Dim paramLine As String
             Dim Param As ParameterControl
             ' The value is all the text after the first "=", and empty when there is none.
-            For Each portName In Params
+            For Each paramLine In Params
                 Application.DoEvents()
                 Param = New ParameterControl
-                Param.VarName = portName.Split("=")(0)
-                Param.VarValue = Mid(portName, portName.Split("=")(0).Length + 2)
+                Param.VarName = paramLine.Split("=")(0)
+                Param.VarValue = Mid(paramLine, paramLine.Split("=")(0).Length + 2)
                 AddHandler Param.ParameterControl_ValueChanged, AddressOf Me.Param_Changed
                 Me.ParamsFlowLayoutPanel.Controls.Add(Param)
             Next
