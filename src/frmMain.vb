@@ -63,7 +63,7 @@ Public Class frmMain
             ' Drops stale bytes so the first line read is the reply to this AT.
             M2ComPort.DiscardInBuffer()
             M2ComPort.DiscardOutBuffer()
-            M2ComPort.Write("AT" & vbCrLf)
+            M2ComPort.Write(AT & vbCrLf)
             Dim cnt_wait As Integer = 10
 
             ' States run in the order WAITING_OK, GETTING_STATUS, STOPPING_M2NET,
@@ -80,26 +80,26 @@ Public Class frmMain
                                 Case "OK"
                                     Op = "GETTING_STATUS"
                                     cnt_wait = 10
-                                    M2ComPort.Write("at+cscriptcmd=1,0" & vbCrLf)
+                                    M2ComPort.Write(STATUS & vbCrLf)
                                 ' The device answered AT with a settings reply, so it is already
                                 ' in settings mode. Leave it, restart autorun, wait 5 s, then
                                 ' start over with AT.
                                 Case "SETTINGS:ERROR"
                                     Op = "STOPPING_SETTINGS"
                                     cnt_wait = 10
-                                    M2ComPort.Write("EXIT")
+                                    M2ComPort.Write(EXIT_CMD)
                                     Thread.Sleep(100)
-                                    M2ComPort.Write("at+cscriptstart=""autorun.out"",1" & vbCrLf)
+                                    M2ComPort.Write(INIT_M2NET & vbCrLf)
                                     Thread.Sleep(5000)
                                     Op = "WAITING_OK"
                                     cnt_wait = 10
-                                    M2ComPort.Write("AT" & vbCrLf)
+                                    M2ComPort.Write(AT & vbCrLf)
                                 Case ""
                                     cnt_wait = cnt_wait - 1
                                 Case "ERROR"
                                     cnt_wait = cnt_wait - 1
                                     Op = "WAITING_OK"
-                                    M2ComPort.Write("AT" & vbCrLf)
+                                    M2ComPort.Write(AT & vbCrLf)
                             End Select
                         Case "GETTING_STATUS"
                             Select Case res
@@ -112,7 +112,7 @@ Public Class frmMain
                                     Else
                                         Me.Op = "STOPPING_M2NET"
                                         cnt_wait = 10
-                                        M2ComPort.Write("at+cscriptcmd=1,2" & vbCrLf)
+                                        M2ComPort.Write(STOP_M2NET & vbCrLf)
                                         Thread.Sleep(1000)
                                     End If
                                 Case "OK"
@@ -136,7 +136,7 @@ Public Class frmMain
                                     Me.Op = "GOING_CONFIG_MODE"
                                     cnt_wait = 10
                                     M2ComPort.DiscardInBuffer()
-                                    M2ComPort.Write("at+cscriptstart=""settings.out"",1" & vbCrLf)
+                                    M2ComPort.Write(INIT_SETTINGS_MODE & vbCrLf)
                                 Case ""
                                     cnt_wait = cnt_wait - 1
                             End Select
@@ -146,7 +146,7 @@ Public Class frmMain
                                     cnt_wait = cnt_wait - 1
                                 Case "SETTINGS:START"
                                     Me.Op = "GETTING_VARS"
-                                    M2ComPort.Write("GETVARS")
+                                    M2ComPort.Write(GET_VARS)
                                     cnt_wait = 10
                                 Case "SETTINGS:ERROR"
                                     cnt_wait = cnt_wait - 1
@@ -179,7 +179,7 @@ Public Class frmMain
                         Op = "GOING_CONFIG_MODE"
                         cnt_wait = 10
                         M2ComPort.DiscardInBuffer()
-                        M2ComPort.Write("at+cscriptstart=""settings.out"",1" & vbCrLf)
+                        M2ComPort.Write(INIT_SETTINGS_MODE & vbCrLf)
                     ElseIf Me.Op = "GETTING_VARS" Then
                         Exit Do
                     Else
@@ -236,7 +236,7 @@ Public Class frmMain
         If M2ComPort.IsOpen Then
             ' EXIT leaves settings mode. Lines are read until the script reports stopped
             ' (+CSCRIPT: 0) or a read times out.
-            M2ComPort.Write("EXIT")
+            M2ComPort.Write(EXIT_CMD)
             Do
                 Try
                     res = M2ComPort.ReadLine
@@ -245,7 +245,7 @@ Public Class frmMain
                 End Try
             Loop Until res.Trim.Equals("+CSCRIPT: 0")
             ' Restarts the normal script, then waits 3 s before closing the port.
-            M2ComPort.Write("at+cscriptstart=""autorun.out"",1" & vbCrLf)
+            M2ComPort.Write(INIT_M2NET & vbCrLf)
             Thread.Sleep(3000)
             M2ComPort.Close()
         End If
@@ -267,11 +267,11 @@ Public Class frmMain
             ' port is closed and the screen reset. If a read times out first, the user is told and
             ' stays connected.
             Try
-                M2ComPort.Write("WRITE")
+                M2ComPort.Write(WRITE_CMD)
                 Do
                     res = M2ComPort.ReadLine
                 Loop Until res.Trim.Equals("SETTINGS:OK")
-                M2ComPort.Write("REBOOT")
+                M2ComPort.Write(REBOOT_CMD)
                 Do
                     res = M2ComPort.ReadLine
                 Loop Until res.Trim.Equals("SETTINGS:OK")
