@@ -217,9 +217,7 @@ Public Class frmMain
 
         ctrl = sender
         If Not M2ComPort.IsOpen Then M2ComPort.Open()
-        Dim textToWrite As String = String.Format("{0}={1}", ctrl.VarName, ctrl.VarValue)
-
-        M2ComPort.Write(textToWrite)
+        M2ComPort.Write(String.Format("{0}={1}", ctrl.VarName, ctrl.VarValue))
         Do
             Try
                 ctrl.ClearError()
