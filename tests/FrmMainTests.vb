@@ -1,5 +1,5 @@
 ''' <summary>
-''' One test a job of frmMain, against the modem stand-in (stubs/Modem) on a pseudo-terminal that
+''' Tests of frmMain, against the modem stand-in (stubs/Modem) on a pseudo-terminal that
 ''' socat links at PORT. Run by run.sh, which preloads the pty library and gives an X display.
 ''' </summary>
 Public Class FrmMainTests
@@ -104,28 +104,28 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
-    Public Sub Job1_ListsTheModemPort()
+    Public Sub ListsTheModemPort()
         Open("APN=m2m.example", "ID=1001")
         Assert.Contains(PORT, Find(Of ComboBox)("cboCOM").Items.OfType(Of WM2NET.COM)().Select(Function(c) c.DeviceID))
         Assert.False(Find(Of Button)("DesconectarButton").Enabled)
     End Sub
 
     <Fact>
-    Public Sub Job2_ConnectShowsStatusAndSettings()
+    Public Sub ConnectShowsStatusAndSettings()
         Open("-signal", "17", "APN=m2m.example", "ID=1001")
         Assert.Equal("", Click("ConectarButton"))
         AssertConnected(17, "m2m.example")
     End Sub
 
     <Fact>
-    Public Sub Job2b_ConnectToDeviceLeftInSettingsMode()
+    Public Sub ConnectToDeviceLeftInSettingsMode()
         Open("-settingsmode", "-signal", "9", "APN=m2m.example", "ID=1001")
         Click("ConectarButton")
         AssertConnected(9, "m2m.example")
     End Sub
 
     <Fact>
-    Public Sub Job2c_PortThatCannotBeOpened()
+    Public Sub PortThatCannotBeOpened()
         Open("APN=m2m.example", "ID=1001")
         StopModem()
         Assert.StartsWith("ERROR al abrir puerto." & vbCrLf, Click("ConectarButton"))
@@ -137,7 +137,7 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
-    Public Sub Job3_AcceptedValueStaysWhiteAndEmptyValueIsRefused()
+    Public Sub AcceptedValueStaysWhiteAndEmptyValueIsRefused()
         Open("APN=m2m.example", "ID=1001")
         Click("ConectarButton")
         Assert.Equal(Color.White, Edit("APN", "other.example").BackColor)
@@ -147,7 +147,7 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
-    Public Sub Job4_SaveKeepsTheEditOnTheDevice()
+    Public Sub SaveKeepsTheEditOnTheDevice()
         Open("APN=m2m.example", "ID=1001")
         Click("ConectarButton")
         Edit("APN", "saved.example")
@@ -161,7 +161,7 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
-    Public Sub Job5_DisconnectDropsTheUnsavedEdit()
+    Public Sub DisconnectDropsTheUnsavedEdit()
         Open("APN=m2m.example", "ID=1001")
         Click("ConectarButton")
         Edit("APN", "unsaved.example")
@@ -172,7 +172,7 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
-    Public Sub Job6_CloseIsRefusedWhileConnected()
+    Public Sub CloseIsRefusedWhileConnected()
         Open("APN=m2m.example", "ID=1001")
         Click("ConectarButton")
         Assert.Equal("Debe desconectarse del dispositivo antes de cerrar la aplicación.", Answer(AddressOf Form.Close))
